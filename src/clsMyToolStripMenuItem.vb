@@ -1,0 +1,63 @@
+''' <summary>
+''' Menu item that keeps its dropdown open and drives FormGomi's timers on mouse enter and leave.
+''' </summary>
+Public Class clsMyToolStripMenuItem
+    Inherits ToolStripMenuItem
+
+    Protected Overrides Sub OnDropDownShow(e As EventArgs)
+        MyBase.OnDropDownShow(e)
+
+    End Sub
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal text As String)
+        MyBase.Text = text
+    End Sub
+
+    Protected Overrides Sub SetBounds(ByVal rect As Rectangle)
+        Dim rectCustom As Rectangle = New Rectangle()
+        rectCustom = rect
+
+        If Not Me.Parent Is Nothing Then
+            If Me.Parent.Name <> "MenuStripAccesos" Then
+                rectCustom.X += 20
+            End If
+        End If
+
+        MyBase.SetBounds(rect)
+    End Sub
+
+    Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
+        MyBase.OnMouseLeave(e)
+
+        ' Items on "MenuStripContext" start no timers. Any other item records itself and starts
+        ' both timers, which OnMouseEnter stops again.
+        If Me.Owner.Name <> "MenuStripContext" Then
+            FormGomi.MenuItemLeave = Me
+            FormGomi.myTimer.Start()
+            FormGomi.myHideTimer.Start()
+        End If
+
+    End Sub
+
+    Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
+        FormGomi.myTimer.Stop()
+        FormGomi.myHideTimer.Stop()
+
+        MyBase.OnMouseEnter(e)
+    End Sub
+
+    ''' <summary>
+    ''' The base is not called, and the dropdown is reopened whenever it would hide.
+    ''' </summary>
+    Protected Overrides Sub OnDropDownHide(ByVal e As EventArgs)
+        Me.ShowDropDown()
+    End Sub
+
+    Private Sub clsMyToolStripMenuItem_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
+        e.Graphics.FillRectangle(Brushes.Transparent, 0, 0, Me.Width, Me.Height)
+        MyBase.OnPaint(e)
+    End Sub
+End Class
