@@ -6,7 +6,7 @@ Imports System.Text
 Public Class FormGomi
 
 #Region "Atributes and methods of the form"
-    Private ZenvirioVersion As String
+    Private ZenvirioVersion As String = Application.ProductVersion
     Private BalloonTipClicked As Boolean
     Private FirstRun As Boolean
 
@@ -116,7 +116,7 @@ Public Class FormGomi
     Public Shared MenuItemContextMenuShown As clsMyToolStripMenuItem = Nothing
     Public Shared PendingClickItemDestinario As Boolean = False
     Private PendingMovement As Byte
-    Private Movement As GrupoMovements
+    Private Movement As New GrupoMovements(1, 2, 3)
     Private MenuItemNuevoEnRaíz As Boolean
 
     Public Shared ThreadRunning As Boolean = False
@@ -544,7 +544,7 @@ Public Class FormGomi
 #End Region
 
 #Region "Notify icon"
-    Private NotifyContextMenu As ContextMenu
+    Private NotifyContextMenu As New ContextMenu
     Friend WithEvents menuItem1 As MenuItem
     Private Sub InitNotifyIcon()
         Try
@@ -563,6 +563,9 @@ Public Class FormGomi
             ShowError(10, "InitNotifyIcon: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
             Me.Close()
         End Try
+    End Sub
+    Private Sub NotifyIconCerrar_Click(sender As Object, e As EventArgs)
+        ToolStripMenuItemCerrar_Click(sender, e)
     End Sub
     Private Sub NotifyIconGomi_BalloonTipClosed(sender As Object, e As EventArgs) Handles NotifyIconGomi.BalloonTipClosed
         BalloonTipClicked = True
@@ -620,6 +623,9 @@ Public Class FormGomi
     End Sub
     Private Sub ToolStripMenuItemActualizar_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemActualizar.Click
         SetFormPositionXY()
+    End Sub
+    Private Sub ToolStripMenuItemCerrar_MouseDown(sender As Object, e As MouseEventArgs) Handles ToolStripMenuItemCerrar.MouseDown, ToolStripMenuItemNuevo.MouseDown
+        CurrentMousePointer = Control.MousePosition
     End Sub
     Private Sub ToolStripMenuItemControl_MouseLeave(sender As Object, e As EventArgs) Handles ToolStripMenuItemControl.MouseLeave
         MenuItemLeave = DirectCast(sender, ToolStripMenuItem)
@@ -825,6 +831,31 @@ Public Class FormGomi
             Me.Focus()
         Catch ex As Exception
             ShowError(10, "MenuItem_MouseHover: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+        End Try
+    End Sub
+    Public Sub MenuItem_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Try
+            CurrentMousePointer = Control.MousePosition
+            If e.Button = MouseButtons.Right Then
+                MenuItemContextMenuShown = DirectCast(sender, clsMyToolStripMenuItem)
+
+                ' Keeps the item's chain of drop-downs open while the context form is shown.
+                Dim current As ToolStripItem = MenuItemContextMenuShown
+                While current IsNot Nothing
+                    If TypeOf current.Owner Is ToolStripDropDown Then
+                        DirectCast(current.Owner, ToolStripDropDown).AutoClose = False
+                    End If
+                    current = current.OwnerItem
+                End While
+
+                frmContext = New FormContextMenu
+                frmContext.Location = CurrentMousePointer
+                Me.TopMost = False
+                frmContext.TopMost = True
+                frmContext.Show()
+            End If
+        Catch ex As Exception
+            ShowError(10, "MenuItem_MouseDown: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Public Sub MenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)

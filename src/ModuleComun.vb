@@ -1,5 +1,19 @@
 Module ModuleComun
 
+    ' The item being edited by FormEditarEnlace, and how its dialog ended.
+    Public MenuItemEditing As clsMyToolStripMenuItem
+    Public CancelEditing As Boolean
+    Public CrearNuevo As Boolean
+
+    ' What each launcher item keeps in its Tag.
+    Public Structure ButtonTagStructure
+        Dim path As String
+        Dim par As String
+        Dim runin As String
+        Dim Xelement As XElement
+        Dim folder As Boolean
+    End Structure
+
     Public Enum MsgErrorId
         err_codigo = 10
         err_web = 11

@@ -58,6 +58,5 @@ Public Class clsMyToolStripMenuItem
 
     Private Sub clsMyToolStripMenuItem_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
         e.Graphics.FillRectangle(Brushes.Transparent, 0, 0, Me.Width, Me.Height)
-        MyBase.OnPaint(e)
     End Sub
 End Class
