@@ -475,11 +475,11 @@ Public Class FormGomi
                 Me.Location = New Point(0, 0)
 
                 SplitContainer1.SplitterDistance = 1
-                maxMenuWidth = Me.Width - MenuStripAccesos.Width - 4
-                SplitContainer1.Left = maxMenuWidth
                 SplitContainer1.Width = MenuStripAccesos.Width + 2
                 If SplitContainer1.Width < 145 Then SplitContainer1.Width = 145
-                SplitContainer1.Top = Screen.GetWorkingArea(Me).Height - (MenuStripAccesos.Items.Count * MenuStripAccesos.Items.Item(0).Height) - 9
+                maxMenuWidth = Me.Width - SplitContainer1.Width - 2
+                SplitContainer1.Left = maxMenuWidth
+                SplitContainer1.Top = Screen.GetWorkingArea(Me).Height - MenuStripAccesos.Items.Cast(Of ToolStripItem).Sum(Function(i) i.GetPreferredSize(Size.Empty).Height) - 9
                 SplitContainer1.Height = Screen.GetWorkingArea(Me).Height - SplitContainer1.Top - 2
 
                 UpdateGreenGrayArrowsInRoot()
@@ -849,7 +849,7 @@ Public Class FormGomi
                 End While
 
                 frmContext = New FormContextMenu
-                frmContext.Location = CurrentMousePointer
+                frmContext.Location = New Point(Math.Max(0, CurrentMousePointer.X - frmContext.Width), Math.Max(0, CurrentMousePointer.Y - frmContext.Height))
                 Me.TopMost = False
                 frmContext.TopMost = True
                 frmContext.Show()

@@ -26,6 +26,15 @@ Public Class clsMyToolStripMenuItem
             End If
         End If
 
+        ' Mono's vertical stack puts every right-aligned item at the same bottom spot: stack them
+        ' bottom-up in the strip's order, as Windows does.
+        If Alignment = ToolStripItemAlignment.Right AndAlso TypeOf Owner Is MenuStrip AndAlso Owner.Orientation = Orientation.Vertical AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+            For Each item As ToolStripItem In Owner.Items
+                If item Is Me Then Exit For
+                If item.Alignment = ToolStripItemAlignment.Right AndAlso item.Available Then rect.Y -= item.Height
+            Next
+        End If
+
         MyBase.SetBounds(rect)
     End Sub
 
