@@ -102,11 +102,13 @@ Public Class FormEditarEnlace
 
         If _openFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             TextBoxEnlace.Text = _openFileDialog.FileName
-            TextBoxDir.Text = Mid(TextBoxEnlace.Text, 1, InStrRev(TextBoxEnlace.Text, "\") - 1)
+            ' The dialog returns "/" separators under Mono, as ButtonAceptar_Click allows.
+            Dim sep As String = If(InStrRev(TextBoxEnlace.Text, "\") > 0, "\", "/")
+            TextBoxDir.Text = Mid(TextBoxEnlace.Text, 1, InStrRev(TextBoxEnlace.Text, sep) - 1)
             If TextBoxNombre.Text = "" Then
-                ' The name is the text between the last "\" and the last ".", uppercased. For
+                ' The name is the text between the last separator and the last ".", uppercased. For
                 ' example, "C:\Tools\my.app.exe" gives "MY.APP".
-                TextBoxNombre.Text = Mid(TextBoxEnlace.Text, InStrRev(TextBoxEnlace.Text, "\") + 1, InStrRev(TextBoxEnlace.Text, ".") - InStrRev(TextBoxEnlace.Text, "\") - 1).ToUpper
+                TextBoxNombre.Text = Mid(TextBoxEnlace.Text, InStrRev(TextBoxEnlace.Text, sep) + 1, InStrRev(TextBoxEnlace.Text, ".") - InStrRev(TextBoxEnlace.Text, sep) - 1).ToUpper
             End If
         End If
     End Sub

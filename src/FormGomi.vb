@@ -940,7 +940,7 @@ Public Class FormGomi
                             End If
                         Case Movement.Dentro
                             menuItem.DropDownItems.Insert(0, MenuItemContextMenuShown)
-                            _itemDestinoNode.Add(_movingNode)
+                            _itemDestinoNode.AddFirst(_movingNode)
                     End Select
 
                     xmlTree.Save(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Zenvirio\datos.xml")
@@ -1187,6 +1187,9 @@ Public Class FormGomi
             xmlProgramas.Add(_itemNode)
             xmlTree.Save(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Zenvirio\datos.xml")
 
+            If MenuItemContextMenuShown.OwnerItem IsNot Nothing Then
+                MenuItemContextMenuShown.GetCurrentParent.Items.Remove(MenuItemContextMenuShown)
+            End If
             MenuStripAccesos.Items.Add(MenuItemContextMenuShown)
 
             ' Force repaint

@@ -43,16 +43,18 @@ Module Gui
     End Sub
 
     ''' <summary>
-    ''' Answers the next modal form that find returns, through its own button, as soon as it shows.
+    ''' Answers the next modal form that find returns, through its own button, once it has shown.
     ''' </summary>
     Public Sub Answer(Of T As Form)(find As Func(Of T), click As Action(Of T))
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        Dim seen As T = Nothing
         AddHandler timer.Tick, Sub()
                                    Dim frm As T = find()
-                                   If frm IsNot Nothing AndAlso frm.Visible Then
+                                   If frm IsNot Nothing AndAlso frm.Visible AndAlso frm Is seen Then
                                        timer.Stop()
-                                       click(frm)
+                                       frm.BeginInvoke(click, frm)
                                    End If
+                                   seen = frm
                                End Sub
         timer.Start()
     End Sub
