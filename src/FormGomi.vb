@@ -239,6 +239,7 @@ Public Class FormGomi
         AddHandler MenuItemEditing.MouseDown, AddressOf MenuItem_MouseDown
 
         Me.MenuStripAccesos.Items.Add(MenuItemEditing)
+        SetFormPositionXY()
         CurrentItems += 1
         Return DirectCast(MenuItemEditing, clsMyToolStripMenuItem)
     End Function
@@ -685,7 +686,7 @@ Public Class FormGomi
     Private Sub SetLanguage(Lang As String)
         Try
             ProgDataSet.Tables("prog").Rows(0)("Language") = Lang
-            ProgDataSet.WriteXml(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\zenvirio\prog.xml", XmlWriteMode.WriteSchema)
+            ProgDataSet.WriteXml(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Zenvirio\prog.xml", XmlWriteMode.WriteSchema)
 
             LoadXMLLanguages()
 

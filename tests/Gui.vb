@@ -22,7 +22,7 @@ Module Gui
                                     f.Show()
                                     Pump()
                                     body(f)
-                                    f.Close()
+                                    If Not f.IsDisposed Then f.Close()
                                 Catch ex As Exception
                                     failure = ex
                                 End Try
