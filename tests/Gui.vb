@@ -1,37 +1,65 @@
 Imports System.Threading
 
 ''' <summary>
-''' Runs a test's body as the program runs it: on a UI thread of its own, with the program's default
+''' Runs a test's body as the program runs it: on the UI thread, with the program's default
 ''' FormGomi loaded from a fresh Documents\Zenvirio (the test command points HOME at a folder of its own).
 ''' </summary>
 Module Gui
     Public ReadOnly DataDir As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "/Zenvirio"
 
-    Public Sub Run(body As Action(Of FormGomi), Optional datos As String = Nothing, Optional prog As String = Nothing)
-        Dim failure As Exception = Nothing
+    ' One UI thread for the whole run, as the program has: Mono's WinForms hands BackgroundWorker
+    ' completions to the first UI thread it saw.
+    Private ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
+    Private ReadOnly UiThread As Thread = StartUiThread()
+
+    Private Function StartUiThread() As Thread
         Dim t As New Thread(Sub()
-                                Try
-                                    Environment.CurrentDirectory = IO.Path.GetDirectoryName(GetType(FormGomi).Assembly.Location)
-                                    If IO.Directory.Exists(DataDir) Then IO.Directory.Delete(DataDir, True)
-                                    If datos IsNot Nothing Then
-                                        IO.Directory.CreateDirectory(DataDir)
-                                        IO.File.WriteAllText(DataDir & "/datos.xml", datos)
-                                        If prog IsNot Nothing Then IO.File.WriteAllText(DataDir & "/prog.xml", prog)
-                                    End If
-                                    Dim f As FormGomi = Global.Zenvirio.My.MyProject.Forms.FormGomi
-                                    f.Show()
-                                    Pump()
-                                    body(f)
-                                    If Not f.IsDisposed Then f.Close()
-                                Catch ex As Exception
-                                    failure = ex
-                                End Try
-                            End Sub)
+                                For Each job In Work.GetConsumingEnumerable()
+                                    job()
+                                Next
+                            End Sub) With {.IsBackground = True}
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
-        t.Join()
+        Return t
+    End Function
+
+    Public Sub Run(body As Action(Of FormGomi), Optional datos As String = Nothing, Optional prog As String = Nothing, Optional before As Action = Nothing)
+        Dim failure As Exception = Nothing
+        Dim done As New ManualResetEventSlim
+        Work.Add(Sub()
+                     Try
+                         Environment.CurrentDirectory = IO.Path.GetDirectoryName(GetType(FormGomi).Assembly.Location)
+                         If IO.Directory.Exists(DataDir) Then IO.Directory.Delete(DataDir, True)
+                         If datos IsNot Nothing Then
+                             IO.Directory.CreateDirectory(DataDir)
+                             IO.File.WriteAllText(DataDir & "/datos.xml", datos)
+                             If prog IsNot Nothing Then IO.File.WriteAllText(DataDir & "/prog.xml", prog)
+                         End If
+                         If before IsNot Nothing Then before()
+                         Dim f As FormGomi = Global.Zenvirio.My.MyProject.Forms.FormGomi
+                         f.Show()
+                         Pump()
+                         body(f)
+                         ' The items reopen their drop-downs whenever these would hide: dispose them with the forms.
+                         For Each item In DropDownItems(f.MenuStripAccesos.Items)
+                             item.DropDown.Dispose()
+                         Next
+                         For Each o In Application.OpenForms.Cast(Of Form).ToList()
+                             o.Dispose()
+                         Next
+                         Pump()
+                     Catch ex As Exception
+                         failure = ex
+                     End Try
+                     done.Set()
+                 End Sub)
+        done.Wait()
         If failure IsNot Nothing Then Throw New Exception(failure.ToString())
     End Sub
+
+    Private Function DropDownItems(items As ToolStripItemCollection) As IEnumerable(Of ToolStripMenuItem)
+        Return items.OfType(Of ToolStripMenuItem).SelectMany(Function(i) {i}.Concat(DropDownItems(i.DropDownItems)))
+    End Function
 
     ''' <summary>Lets the UI thread handle what is waiting.</summary>
     Public Sub Pump(Optional ms As Integer = 200)
