@@ -7,6 +7,13 @@ Public Class SessionTests
         GetType(NotifyIcon).GetMethod("On" & eventName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.NotifyIconGomi, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>Takes out what the tests wrote into Mono's machine-wide registry.</summary>
+    Private Shared Sub ClearLookUps()
+        Registry.ClassesRoot.DeleteSubKeyTree("Applications", False)
+        Registry.ClassesRoot.DeleteSubKeyTree("ChromeHTML", False)
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Classes", False)
+    End Sub
+
     <Fact>
     Public Sub TheRegistryLookUpsCutQuoteOrFindNothing()
         Try
@@ -16,9 +23,7 @@ Public Class SessionTests
             Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Classes\CLSID\{E}\LocalServer32", "", "\apps\EXCEL.EXE /automation")
             Assert.Equal({"\apps\notepad.exe", "\apps\chrome.exe", "\apps\EXCEL.EXE", ""}, {GetNotePadPath(), GetGoogleChrome(), GetExcelPath(), GetOpera()})
         Finally
-            Registry.ClassesRoot.DeleteSubKeyTree("Applications", False)
-            Registry.ClassesRoot.DeleteSubKeyTree("ChromeHTML", False)
-            Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Classes", False)
+            ClearLookUps()
         End Try
     End Sub
 
@@ -46,8 +51,7 @@ Public Class SessionTests
                         Assert.Equal("WORD", CType(f.MenuStripAccesos.Items(2), ToolStripMenuItem).DropDownItems(0).Text)
                     End Sub)
         Finally
-            Registry.ClassesRoot.DeleteSubKeyTree("Applications", False)
-            Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Classes", False)
+            ClearLookUps()
         End Try
     End Sub
 
