@@ -70,6 +70,14 @@ Module Gui
         End While
     End Sub
 
+    ''' <summary>Lets the UI thread work while the condition holds, 15 seconds at the most.</summary>
+    Public Sub PumpWhile(condition As Func(Of Boolean))
+        Dim until As Date = Now.AddSeconds(15)
+        While condition() AndAlso Now < until
+            Pump(100)
+        End While
+    End Sub
+
     ''' <summary>
     ''' Answers the next modal form that find returns, through its own button, once it has shown.
     ''' </summary>

@@ -44,10 +44,7 @@ Public Class ItemTests
         IO.File.Delete(folder & "/out.txt")
         Gui.Run(Sub(f)
                     Item(f, "Run").PerformClick()
-                    Dim until As Date = Now.AddSeconds(10)
-                    While Not IO.File.Exists(folder & "/out.txt") AndAlso Now < until
-                        Pump(100)
-                    End While
+                    PumpWhile(Function() Not IO.File.Exists(folder & "/out.txt"))
                     Assert.Equal(folder, IO.File.ReadAllText(folder & "/out.txt").Trim())
                 End Sub, Datos("<ITEM title='Run' path='/bin/sh' par='-c &quot;pwd &gt; out.txt&quot;' runin='" & folder & "'/>"))
     End Sub

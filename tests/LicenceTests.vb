@@ -44,13 +44,6 @@ Public Class LicenceTests
                                            End Sub)
     End Sub
 
-    Private Shared Sub PumpWhile(condition As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(15)
-        While condition() AndAlso Now < until
-            Pump(100)
-        End While
-    End Sub
-
     <Fact>
     Public Sub ASavedKeyIsRefusedClearedAndErr13Shown()
         Dim shown As String = Nothing
