@@ -7,6 +7,9 @@ Public Class clsMyToolStripMenuItem
     Protected Overrides Sub OnDropDownShow(e As EventArgs)
         MyBase.OnDropDownShow(e)
 
+        ' Mono's ShowDropDown ignores DropDownDirection and places the drop-down by the drop-down's
+        ' own direction: hand it this item's, so that it opens to the left as on Windows.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then DropDown.DefaultDropDownDirection = DropDownDirection
     End Sub
 
     Public Sub New()
