@@ -568,10 +568,17 @@ Public Class FormGomi
     Private Sub NotifyIconCerrar_Click(sender As Object, e As EventArgs)
         ToolStripMenuItemCerrar_Click(sender, e)
     End Sub
+    Private Sub FormGomi_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Mono's NotifyIcon ignores the designer's container, so nothing disposes it: an icon still
+        ' visible when mono ends is removed by its finalizer, which hangs or throws under a tray.
+        NotifyIconGomi.Visible = False
+    End Sub
     Private Sub NotifyIconGomi_BalloonTipClosed(sender As Object, e As EventArgs) Handles NotifyIconGomi.BalloonTipClosed
         BalloonTipClicked = True
     End Sub
     Private Sub NotifyIconGomi_Click(sender As Object, e As EventArgs) Handles NotifyIconGomi.Click
+        ' Mono raises the click after the icon's menu, whose Close may already have ended the form.
+        If IsDisposed Then Exit Sub
         myHideTimer.Stop()
         TimerEventHideDropDowns(myTimer, New EventArgs)
 

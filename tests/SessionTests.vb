@@ -103,6 +103,9 @@ Public Class SessionTests
                     f.NotifyIconGomi.ContextMenu.MenuItems(0).PerformClick()
                     Assert.False(f.Visible)
                     Assert.False(f.NotifyIconGomi.Visible)
+                    ' Mono raises the icon's click after its menu: it must not make a second FormGomi.
+                    RaiseIcon(f, "Click")
+                    Assert.Same(f, Global.Zenvirio.My.MyProject.Forms.m_FormGomi)
                 End Sub, OneRoot)
     End Sub
 
@@ -122,6 +125,7 @@ Public Class SessionTests
                     ShowError(MsgErrorId.err_codigo, "", True)
                     Pump()
                     Assert.False(f.Visible)
+                    Assert.False(f.NotifyIconGomi.Visible)
                 End Sub, OneRoot)
     End Sub
 End Class
