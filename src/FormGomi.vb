@@ -734,8 +734,6 @@ Public Class FormGomi
         Dim bRunin As Boolean
         Dim _menuItem As clsMyToolStripMenuItem
 
-        bRunin = False
-
         Try
             If Not inXmlNode Is Nothing Then
                 For Each node As XNode In inXmlNode.Nodes
@@ -768,6 +766,7 @@ Public Class FormGomi
                                             _itemTage.folder = False
                                             _menuItem.Image = ExtractIconMS.GetIcon(_itemTage.path).ToBitmap
                                             If _itemTage.path <> "" Then
+                                                bRunin = False
                                                 If element.Attribute("runin") Is Nothing Then
                                                     bRunin = True
                                                 ElseIf element.Attribute("runin").Value = "" Then

@@ -46,7 +46,7 @@ Public Class ItemTests
                     Item(f, "Run").PerformClick()
                     PumpWhile(Function() Not IO.File.Exists(folder & "/out.txt"))
                     Assert.Equal(folder, IO.File.ReadAllText(folder & "/out.txt").Trim())
-                End Sub, Datos("<ITEM title='Run' path='/bin/sh' par='-c &quot;pwd &gt; out.txt&quot;' runin='" & folder & "'/>"))
+                End Sub, Datos("<ITEM title='Plain' path='/bin/true' par='' runin=''/>", "<ITEM title='Run' path='/bin/sh' par='-c &quot;pwd &gt; out.txt&quot;' runin='" & folder & "'/>"))
     End Sub
 
     <Fact>
