@@ -5,6 +5,7 @@ Public Class ExtractIconMS
 
     Private Declare Function SHGetFileInfo Lib "shell32.dll" Alias "SHGetFileInfo" (ByVal pszPath As String, ByVal _
     dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     Private Const SHGFI_ICON As Integer = &H100
     Private Const SHGFI_SMALLICON As Integer = &H1
     Private Const SHGFI_LARGEICON As Integer = &H0
@@ -37,12 +38,17 @@ Public Class ExtractIconMS
                 ' Mid returns fewer characters for short paths rather than failing.
                 Dim str As String = Mid(Path, 1, 4).ToUpper()
                 If str = "HTTP" OrElse str = "WWW." Then
-                    Return Icon.FromHandle(My.Resources.ico_web.GetHicon)
+                    ' The icon returned owns a copy of the handle, so the one GetHicon made is destroyed.
+                    Dim hIcon As IntPtr = My.Resources.ico_web.GetHicon
+                    Dim WebIcon As Icon = DirectCast(Icon.FromHandle(hIcon).Clone(), Icon)
+                    DestroyIcon(hIcon)
+                    Return WebIcon
                 Else
                     Return My.Resources.icon
                 End If
             Else
-                Dim ActualIcon As Icon = Icon.FromHandle(fi.hIcon)
+                Dim ActualIcon As Icon = DirectCast(Icon.FromHandle(fi.hIcon).Clone(), Icon)
+                DestroyIcon(fi.hIcon)
                 If ActualIcon IsNot Nothing Then
                     Return ActualIcon
                 Else

@@ -106,9 +106,11 @@ Public Class FormEditarEnlace
             Dim sep As String = If(InStrRev(TextBoxEnlace.Text, "\") > 0, "\", "/")
             TextBoxDir.Text = Mid(TextBoxEnlace.Text, 1, InStrRev(TextBoxEnlace.Text, sep) - 1)
             If TextBoxNombre.Text = "" Then
-                ' The name is the text between the last separator and the last ".", uppercased. For
-                ' example, "C:\Tools\my.app.exe" gives "MY.APP".
-                TextBoxNombre.Text = Mid(TextBoxEnlace.Text, InStrRev(TextBoxEnlace.Text, sep) + 1, InStrRev(TextBoxEnlace.Text, ".") - InStrRev(TextBoxEnlace.Text, sep) - 1).ToUpper
+                ' The name is the text between the last separator and the last "." (or the end, when
+                ' the file name has no "."), uppercased. For example, "C:\Tools\my.app.exe" gives "MY.APP".
+                Dim dot As Integer = InStrRev(TextBoxEnlace.Text, ".")
+                If dot < InStrRev(TextBoxEnlace.Text, sep) Then dot = Len(TextBoxEnlace.Text) + 1
+                TextBoxNombre.Text = Mid(TextBoxEnlace.Text, InStrRev(TextBoxEnlace.Text, sep) + 1, dot - InStrRev(TextBoxEnlace.Text, sep) - 1).ToUpper
             End If
         End If
     End Sub

@@ -401,16 +401,16 @@ Public Class FormGomi
             Dim DataDir As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             If Not System.IO.Directory.Exists(DataDir & "\Zenvirio") Then
                 System.IO.Directory.CreateDirectory(DataDir & "\Zenvirio")
-                System.IO.File.Copy(Environment.CurrentDirectory & "\InitDatos.xml", DataDir & "\Zenvirio\datos.xml")
+                System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "\InitDatos.xml", DataDir & "\Zenvirio\datos.xml")
                 FirstRun = True
             ElseIf Not System.IO.File.Exists(DataDir & "\Zenvirio\datos.xml") Then
-                System.IO.File.Copy(Environment.CurrentDirectory & "\InitDatos.xml", DataDir & "\Zenvirio\datos.xml")
+                System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "\InitDatos.xml", DataDir & "\Zenvirio\datos.xml")
                 FirstRun = True
             End If
             If Not System.IO.File.Exists(DataDir & "\Zenvirio\prog.xml") Then
-                System.IO.File.Copy(Environment.CurrentDirectory & "\InitProg.xml", DataDir & "\Zenvirio\prog.xml")
+                System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "\InitProg.xml", DataDir & "\Zenvirio\prog.xml")
             End If
-            System.IO.File.Copy(Environment.CurrentDirectory & "\InitLanguages.xml", DataDir & "\Zenvirio\languages.xml", True)
+            System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "\InitLanguages.xml", DataDir & "\Zenvirio\languages.xml", True)
         Catch ex As Exception
             ShowError(10, "FindCreateXMLDatos: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
@@ -441,6 +441,7 @@ Public Class FormGomi
             ThreadProc.StartInfo.Arguments = _itemTage.par
             ThreadProc.StartInfo.CreateNoWindow = True
             ThreadProc.Start()
+            ThreadProc.Dispose()
             ThreadRunning = True
         Catch ex As Exception
             ThreadError = True
@@ -1558,6 +1559,7 @@ Public Class FormGomi
             ArrSplitPreviousMsgSimple = Split(Msg, "#")
             If ArrSplitPreviousMsgSimple.Count > 1 Then
 
+                TempNewText = ""
                 For Each SingleText In ArrSplitPreviousMsgSimple
                     TempNewText = TempNewText & SingleText & Environment.NewLine
                 Next

@@ -205,6 +205,7 @@ Module ModuleComun
             With RegKey
                 .OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
                 .SetValue(ApplicationName, ApplicationPath)
+                .Close()
             End With
         Catch ex As Exception
         End Try

@@ -58,6 +58,10 @@ Public Class clsMenuRenderer
         e.Graphics.FillRectangle(dc, r2)
         e.Graphics.FillRectangle(Brushes.White, r3)
         e.Graphics.DrawRectangle(pen, rect)
+        bc.Dispose()
+        dc.Dispose()
+        rb.Dispose()
+        pen.Dispose()
 
     End Sub
 
@@ -78,6 +82,8 @@ Public Class clsMenuRenderer
             e.Graphics.FillRectangle(sb, r2)
             e.Graphics.FillRectangle(sbX, r4)
             e.Graphics.DrawImage(e.Image, New Point(5, 3))
+            sb.Dispose()
+            sbX.Dispose()
 
         Else
 
@@ -91,6 +97,8 @@ Public Class clsMenuRenderer
             e.Graphics.FillRectangle(sbX, r4)
 
             e.Graphics.DrawImage(e.Image, New Point(5, 3))
+            sb.Dispose()
+            sbX.Dispose()
 
         End If
     End Sub
@@ -106,6 +114,8 @@ Public Class clsMenuRenderer
         Dim r3 As Rectangle = New Rectangle(32, 4, e.Item.Width - 32, 1)
         e.Graphics.FillRectangle(dc, r2)
         e.Graphics.FillRectangle(dcy, r3)
+        dc.Dispose()
+        dcy.Dispose()
     End Sub
 
     Protected Overrides Sub OnRenderMenuItemBackground(ByVal e As ToolStripItemRenderEventArgs)

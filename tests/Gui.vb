@@ -28,7 +28,8 @@ Module Gui
         Dim done As New ManualResetEventSlim
         Work.Add(Sub()
                      Try
-                         Environment.CurrentDirectory = IO.Path.GetDirectoryName(GetType(FormGomi).Assembly.Location)
+                         ' Started at login, the program runs in another folder than its own.
+                         Environment.CurrentDirectory = IO.Path.GetTempPath()
                          If IO.Directory.Exists(DataDir) Then IO.Directory.Delete(DataDir, True)
                          If datos IsNot Nothing Then
                              IO.Directory.CreateDirectory(DataDir)

@@ -152,23 +152,34 @@ Public Class ItemTests
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "zenvirio-browse")
         IO.Directory.CreateDirectory(folder)
         IO.File.WriteAllText(folder & "/my.tool.exe", "")
+        IO.File.WriteAllText(folder & "/mytool", "")
         Gui.Run(Sub(f)
-                    Dim path As String = Nothing, dir As String = Nothing, title As String = Nothing
+                    Dim path As String = Nothing, dir As String = Nothing, title As String = Nothing, bare As String = Nothing
                     Answer(Function() FormGomi.frm, Sub(d)
-                                                        Answer(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(o) Not TypeOf o Is FormGomi AndAlso Not TypeOf o Is FormEditarEnlace),
-                                                               Sub(o)
-                                                                   Dim all = Controls(o)
-                                                                   all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = folder & "/my.tool.exe"
-                                                                   all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                                                               End Sub)
-                                                        d.ButtonEnlace.PerformClick()
+                                                        Dim pick = Sub(file As String)
+                                                                       Answer(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(o) Not TypeOf o Is FormGomi AndAlso Not TypeOf o Is FormEditarEnlace),
+                                                                              Sub(o)
+                                                                                  Dim all = Controls(o)
+                                                                                  all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = file
+                                                                                  all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                                                              End Sub)
+                                                                       d.ButtonEnlace.PerformClick()
+                                                                   End Sub
+                                                        pick(folder & "/my.tool.exe")
                                                         path = d.TextBoxEnlace.Text
                                                         dir = d.TextBoxDir.Text
                                                         title = d.TextBoxNombre.Text
+                                                        d.TextBoxNombre.Text = ""
+                                                        Try
+                                                            pick(folder & "/mytool")
+                                                            bare = d.TextBoxNombre.Text
+                                                        Catch ex As Exception
+                                                            bare = ex.Message
+                                                        End Try
                                                         d.ButtonCerrar.PerformClick()
                                                     End Sub)
                     f.ToolStripMenuItemNuevo.PerformClick()
-                    Assert.Equal({folder & "/my.tool.exe", folder, "MY.TOOL"}, {path, dir, title})
+                    Assert.Equal({folder & "/my.tool.exe", folder, "MY.TOOL", "MYTOOL"}, {path, dir, title, bare})
                 End Sub, ThreeRoots)
     End Sub
 
