@@ -8,7 +8,7 @@ Imports Microsoft.VisualBasic.MsgBoxResult
 Public Class FormMsgBox
     Public FocusInitialized As Boolean = False
 
-    Private Sub FormEditarEnlace_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormMsgBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FormGomi.myHideTimer.Stop()
 
         ' Only the bare style values match. A style combined with icon flags shows both buttons.
