@@ -255,7 +255,7 @@ Public Class FormGomi
         Dim _button As ButtonTagStructure
         Dim _parentNode As XElement
         Dim _item As XElement
-        Dim _itemTage As ButtonTagStructure
+        Dim _itemTag As ButtonTagStructure
 
         Dim ns As XNamespace = ""
         Dim ItemName As XName = ns.GetName(ItemNodeName)
@@ -312,8 +312,8 @@ Public Class FormGomi
             If OwnerItem Is Nothing Then
                 _parentNode = xmlProgramas
             Else
-                _itemTage = OwnerItem.Tag
-                _parentNode = _itemTage.Xelement
+                _itemTag = OwnerItem.Tag
+                _parentNode = _itemTag.Xelement
             End If
             _parentNode.Add(_item)
             xmlTree.Save(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Zenvirio\datos.xml")
@@ -332,8 +332,8 @@ Public Class FormGomi
             Else
                 OwnerItem.DropDownItems.Add(MenuItemEditing)
                 OwnerItem.ShowDropDown()
-                _itemTage = OwnerItem.Tag
-                If _itemTage.folder Then
+                _itemTag = OwnerItem.Tag
+                If _itemTag.folder Then
                     OwnerItem.Image = My.Resources.flecha_left_verde
                 End If
             End If
@@ -430,15 +430,15 @@ Public Class FormGomi
         End If
     End Sub
     Public Shared Sub ThreadExecuteAcceso()
-        Dim _itemTage As ButtonTagStructure
+        Dim _itemTag As ButtonTagStructure
 
         Dim ThreadProc As New System.Diagnostics.Process
-        _itemTage = EventMenu.Tag
+        _itemTag = EventMenu.Tag
 
         Try
-            ThreadProc.StartInfo.FileName = _itemTage.path
-            ThreadProc.StartInfo.WorkingDirectory = _itemTage.runin
-            ThreadProc.StartInfo.Arguments = _itemTage.par
+            ThreadProc.StartInfo.FileName = _itemTag.path
+            ThreadProc.StartInfo.WorkingDirectory = _itemTag.runin
+            ThreadProc.StartInfo.Arguments = _itemTag.par
             ThreadProc.StartInfo.CreateNoWindow = True
             ThreadProc.Start()
             ThreadProc.Dispose()
@@ -494,21 +494,21 @@ Public Class FormGomi
         End Try
     End Sub
     Private Sub UpdateGreenGrayArrowsInRoot()
-        Dim buttonTage As ButtonTagStructure
+        Dim buttonTag As ButtonTagStructure
 
         Try
             For Each menuitemfound As ToolStripMenuItem In MenuStripAccesos.Items
                 If TypeOf menuitemfound.Tag Is ButtonTagStructure Then
-                    buttonTage = menuitemfound.Tag
+                    buttonTag = menuitemfound.Tag
 
                     If menuitemfound.HasDropDownItems Then
-                        If buttonTage.folder Then
+                        If buttonTag.folder Then
                             menuitemfound.Image = My.Resources.flecha_left_verde
                         End If
 
                         UpdateGreenGrayArrowsInSubs(menuitemfound.DropDownItems)
                     Else
-                        If buttonTage.folder Then
+                        If buttonTag.folder Then
                             menuitemfound.Image = My.Resources.flecha_left_gray
                         End If
                     End If
@@ -519,21 +519,21 @@ Public Class FormGomi
         End Try
     End Sub
     Private Sub UpdateGreenGrayArrowsInSubs(menuitemsfound As ToolStripItemCollection)
-        Dim buttonTage As ButtonTagStructure
+        Dim buttonTag As ButtonTagStructure
 
         Try
             For Each menuitemfound As clsMyToolStripMenuItem In menuitemsfound
                 If TypeOf menuitemfound.Tag Is ButtonTagStructure Then
 
-                    buttonTage = menuitemfound.Tag
+                    buttonTag = menuitemfound.Tag
 
                     If menuitemfound.HasDropDownItems Then
-                        If buttonTage.folder Then
+                        If buttonTag.folder Then
                             menuitemfound.Image = My.Resources.flecha_left_verde
                         End If
                         UpdateGreenGrayArrowsInSubs(menuitemfound.DropDownItems)
                     Else
-                        If buttonTage.folder Then
+                        If buttonTag.folder Then
                             menuitemfound.Image = My.Resources.flecha_left_gray
                         End If
                     End If
@@ -731,7 +731,7 @@ Public Class FormGomi
         End Try
     End Sub
     Private Sub AddProgNode(ByRef inXmlNode As XElement, CurrentMenuItem As clsMyToolStripMenuItem)
-        Dim _itemTage As ButtonTagStructure
+        Dim _itemTag As ButtonTagStructure
         Dim bRunin As Boolean
         Dim _menuItem As clsMyToolStripMenuItem
 
@@ -755,18 +755,18 @@ Public Class FormGomi
                                         _menuItem.RightToLeft = Windows.Forms.RightToLeft.No
                                         _menuItem.DropDownDirection = ToolStripDropDownDirection.Left
 
-                                        _itemTage = New ButtonTagStructure
-                                        _itemTage.Xelement = element
+                                        _itemTag = New ButtonTagStructure
+                                        _itemTag.Xelement = element
                                         If element.Attribute("path") = "" Or element.Attribute("path") Is Nothing Then
-                                            _itemTage.path = ""
-                                            _itemTage.folder = True
+                                            _itemTag.path = ""
+                                            _itemTag.folder = True
                                             _menuItem.Image = My.Resources.flecha_left_gray
-                                            _itemTage.runin = ""
+                                            _itemTag.runin = ""
                                         Else
-                                            _itemTage.path = element.Attribute("path").Value
-                                            _itemTage.folder = False
-                                            _menuItem.Image = ExtractIconMS.GetIcon(_itemTage.path).ToBitmap
-                                            If _itemTage.path <> "" Then
+                                            _itemTag.path = element.Attribute("path").Value
+                                            _itemTag.folder = False
+                                            _menuItem.Image = ExtractIconMS.GetIcon(_itemTag.path).ToBitmap
+                                            If _itemTag.path <> "" Then
                                                 bRunin = False
                                                 If element.Attribute("runin") Is Nothing Then
                                                     bRunin = True
@@ -775,27 +775,27 @@ Public Class FormGomi
                                                 End If
 
                                                 If bRunin Then
-                                                    If InStrRev(_itemTage.path, "\") > 0 Then
-                                                        _itemTage.runin = Mid(_itemTage.path, 1, InStrRev(_itemTage.path, "\") - 1)
-                                                    ElseIf InStrRev(_itemTage.path, "/") > 0 Then
-                                                        _itemTage.runin = Mid(_itemTage.path, 1, InStrRev(_itemTage.path, "/") - 1)
+                                                    If InStrRev(_itemTag.path, "\") > 0 Then
+                                                        _itemTag.runin = Mid(_itemTag.path, 1, InStrRev(_itemTag.path, "\") - 1)
+                                                    ElseIf InStrRev(_itemTag.path, "/") > 0 Then
+                                                        _itemTag.runin = Mid(_itemTag.path, 1, InStrRev(_itemTag.path, "/") - 1)
                                                     Else
-                                                        _itemTage.runin = ""
+                                                        _itemTag.runin = ""
                                                     End If
                                                 Else
-                                                    _itemTage.runin = element.Attribute("runin").Value
+                                                    _itemTag.runin = element.Attribute("runin").Value
                                                 End If
                                             Else
-                                                _itemTage.runin = ""
+                                                _itemTag.runin = ""
                                             End If
                                         End If
 
                                         If element.Attribute("par") Is Nothing Then
-                                            _itemTage.par = ""
+                                            _itemTag.par = ""
                                         Else
-                                            _itemTage.par = element.Attribute("par").Value
+                                            _itemTag.par = element.Attribute("par").Value
                                         End If
-                                        _menuItem.Tag = _itemTage
+                                        _menuItem.Tag = _itemTag
                                         AddHandler _menuItem.MouseHover, AddressOf MenuItem_MouseHover
                                         AddHandler _menuItem.Click, AddressOf MenuItem_Click
                                         AddHandler _menuItem.MouseDown, AddressOf MenuItem_MouseDown
@@ -868,25 +868,25 @@ Public Class FormGomi
     End Sub
     Public Sub MenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim menuItem As clsMyToolStripMenuItem
-        Dim _thisNodeTage As ButtonTagStructure
+        Dim _thisNodeTag As ButtonTagStructure
         Dim _itemDestinoNode As XElement
         Dim _movingNode As XElement
         Dim _newItem As clsMyToolStripMenuItem
-        Dim _itemTage As ButtonTagStructure
+        Dim _itemTag As ButtonTagStructure
         Dim _parent As clsMyToolStripMenuItem
         Try
             menuItem = DirectCast(sender, clsMyToolStripMenuItem)
             EventMenu = DirectCast(sender, clsMyToolStripMenuItem)
             If PendingClickItemDestinario And Not IsNothing(MenuItemContextMenuShown) Then
                 If EventMenu IsNot MenuItemContextMenuShown Then
-                    _itemTage = MenuItemContextMenuShown.Tag
-                    _movingNode = _itemTage.Xelement
+                    _itemTag = MenuItemContextMenuShown.Tag
+                    _movingNode = _itemTag.Xelement
                     If _movingNode.Parent IsNot Nothing Then
                         _movingNode.Remove()
                     End If
 
-                    _itemTage = menuItem.Tag
-                    _itemDestinoNode = _itemTage.Xelement
+                    _itemTag = menuItem.Tag
+                    _itemDestinoNode = _itemTag.Xelement
 
                     Select Case PendingMovement
                         Case Movement.Encima
@@ -968,8 +968,8 @@ Public Class FormGomi
             Else
                 PendingClickItemDestinario = False
 
-                _thisNodeTage = DirectCast(menuItem.Tag, ButtonTagStructure)
-                If _thisNodeTage.path <> "" Then
+                _thisNodeTag = DirectCast(menuItem.Tag, ButtonTagStructure)
+                If _thisNodeTag.path <> "" Then
                     OpenProgDoc()
                 End If
             End If
@@ -995,7 +995,7 @@ Public Class FormGomi
 #End Region
 
     Public Sub MenuItemModificar_Click(sender As Object, e As EventArgs)
-        Dim _itemTage As ButtonTagStructure
+        Dim _itemTag As ButtonTagStructure
         Dim _itemXmlNode As XElement
 
         Try
@@ -1004,13 +1004,13 @@ Public Class FormGomi
             OpenFormEditar(False)
             If Not CancelEditing Then
                 If Not xmlTree Is Nothing Then
-                    _itemTage = DirectCast(MenuItemEditing.Tag, ButtonTagStructure)
-                    _itemXmlNode = _itemTage.Xelement
+                    _itemTag = DirectCast(MenuItemEditing.Tag, ButtonTagStructure)
+                    _itemXmlNode = _itemTag.Xelement
                     With _itemXmlNode
                         .Attribute("title").Value = MenuItemEditing.Text
-                        If Not .Attribute("path") Is Nothing Then .Attribute("path").Value = _itemTage.path
-                        If Not .Attribute("par") Is Nothing Then .Attribute("par").Value = _itemTage.par
-                        If Not .Attribute("runin") Is Nothing Then .Attribute("runin").Value = _itemTage.runin
+                        If Not .Attribute("path") Is Nothing Then .Attribute("path").Value = _itemTag.path
+                        If Not .Attribute("par") Is Nothing Then .Attribute("par").Value = _itemTag.par
+                        If Not .Attribute("runin") Is Nothing Then .Attribute("runin").Value = _itemTag.runin
                     End With
                     xmlTree.Save(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Zenvirio\datos.xml")
                     If MenuItemEditing.OwnerItem Is Nothing Then SetFormPositionXY()
@@ -1075,8 +1075,8 @@ Public Class FormGomi
     End Sub
 
     Public Sub MenuItemNuevo_Click(sender As Object, e As EventArgs)
-        Dim _itemTage As ButtonTagStructure
-        Dim _parentTage As ButtonTagStructure
+        Dim _itemTag As ButtonTagStructure
+        Dim _parentTag As ButtonTagStructure
         Dim _itemRootXmlNode As XElement
         Dim _newXmlItem As XElement
 
@@ -1089,15 +1089,15 @@ Public Class FormGomi
                 MenuItemEditing = New clsMyToolStripMenuItem
                 MenuItemEditing.Padding = New Padding(2, 2, 2, 2)
                 MenuItemEditing.RightToLeft = Windows.Forms.RightToLeft.No
-                _itemTage = New ButtonTagStructure
-                _itemTage.path = ""
-                _itemTage.par = ""
-                MenuItemEditing.Tag = _itemTage
+                _itemTag = New ButtonTagStructure
+                _itemTag.path = ""
+                _itemTag.par = ""
+                MenuItemEditing.Tag = _itemTag
 
                 CrearNuevo = True
                 OpenFormEditar(True)
                 If Not CancelEditing Then
-                    _itemTage = DirectCast(MenuItemEditing.Tag, ButtonTagStructure)
+                    _itemTag = DirectCast(MenuItemEditing.Tag, ButtonTagStructure)
 
                     MenuItemEditing.BackColor = Color.FromName("WhiteSmoke")
                     MenuItemEditing.ImageAlign = ContentAlignment.MiddleLeft
@@ -1124,32 +1124,32 @@ Public Class FormGomi
                     _newXmlItem = _item_1
                     With _newXmlItem
                         .Attribute("title").Value = MenuItemEditing.Text
-                        .Attribute("path").Value = _itemTage.path
-                        .Attribute("par").Value = _itemTage.par
-                        .Attribute("runin").Value = _itemTage.runin
+                        .Attribute("path").Value = _itemTag.path
+                        .Attribute("par").Value = _itemTag.par
+                        .Attribute("runin").Value = _itemTag.runin
                     End With
 
                     If MenuItemNuevoEnRaíz Then
                         _itemRootXmlNode = xmlProgramas
                     Else
-                        _parentTage = MenuItemContextMenuShown.Tag
-                        _itemRootXmlNode = _parentTage.Xelement
+                        _parentTag = MenuItemContextMenuShown.Tag
+                        _itemRootXmlNode = _parentTag.Xelement
                     End If
 
                     _itemRootXmlNode.Add(_newXmlItem)
 
                     xmlTree.Save(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Zenvirio\datos.xml")
 
-                    _itemTage.Xelement = _newXmlItem
+                    _itemTag.Xelement = _newXmlItem
 
-                    If _itemTage.path = "" Or _itemTage.path Is Nothing Then
+                    If _itemTag.path = "" Or _itemTag.path Is Nothing Then
                         MenuItemEditing.Image = My.Resources.flecha_left_gray
-                        _itemTage.folder = True
+                        _itemTag.folder = True
                     Else
-                        MenuItemEditing.Image = ExtractIconMS.GetIcon(_itemTage.path).ToBitmap()
-                        _itemTage.folder = False
+                        MenuItemEditing.Image = ExtractIconMS.GetIcon(_itemTag.path).ToBitmap()
+                        _itemTag.folder = False
                     End If
-                    MenuItemEditing.Tag = _itemTage
+                    MenuItemEditing.Tag = _itemTag
 
                     AddHandler MenuItemEditing.MouseHover, AddressOf MenuItem_MouseHover
                     AddHandler MenuItemEditing.Click, AddressOf MenuItem_Click
@@ -1161,8 +1161,8 @@ Public Class FormGomi
                     Else
                         MenuItemContextMenuShown.DropDownItems.Add(MenuItemEditing)
                         MenuItemContextMenuShown.ShowDropDown()
-                        _parentTage = MenuItemContextMenuShown.Tag
-                        If _parentTage.folder Then
+                        _parentTag = MenuItemContextMenuShown.Tag
+                        If _parentTag.folder Then
                             MenuItemContextMenuShown.Image = My.Resources.flecha_left_verde
                         End If
                     End If
@@ -1185,12 +1185,12 @@ Public Class FormGomi
         End Try
     End Sub
     Public Sub MenuItemMoverARaiz_Click(sender As Object, e As EventArgs)
-        Dim _itemTage As ButtonTagStructure
+        Dim _itemTag As ButtonTagStructure
         Dim _itemNode As XElement
 
         Try
-            _itemTage = MenuItemContextMenuShown.Tag
-            _itemNode = _itemTage.Xelement
+            _itemTag = MenuItemContextMenuShown.Tag
+            _itemNode = _itemTag.Xelement
             _itemNode.Remove()
             xmlProgramas.Add(_itemNode)
             xmlTree.Save(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Zenvirio\datos.xml")
@@ -1208,7 +1208,7 @@ Public Class FormGomi
     End Sub
     Public Sub MenuItemEliminar_Click(sender As Object, e As EventArgs)
         Dim _parentMenu As clsMyToolStripMenuItem
-        Dim _itemTage As ButtonTagStructure
+        Dim _itemTag As ButtonTagStructure
         Try
             myHideTimer.Stop()
             myTimer.Stop()
@@ -1216,8 +1216,8 @@ Public Class FormGomi
             MenuItemEditing = MenuItemContextMenuShown
             If ShowMsgBox(MenuItemEditing.Text & vbNewLine & vbNewLine, "TxtDel", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
 
-                _itemTage = MenuItemEditing.Tag
-                _itemTage.Xelement.Remove()
+                _itemTag = MenuItemEditing.Tag
+                _itemTag.Xelement.Remove()
                 xmlTree.Save(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Zenvirio\datos.xml")
 
                 If MenuItemEditing.OwnerItem Is Nothing Then
@@ -1228,8 +1228,8 @@ Public Class FormGomi
                     With _parentMenu
                         .DropDownItems.Remove(MenuItemEditing)
 
-                        _itemTage = .Tag
-                        If _itemTage.folder Then
+                        _itemTag = .Tag
+                        If _itemTag.folder Then
                             If Not .HasDropDownItems Then
                                 .Image = My.Resources.flecha_left_gray
                             End If
