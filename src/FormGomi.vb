@@ -183,14 +183,14 @@ Public Class FormGomi
     End Sub
     Public Function AddDefaultFolder(Folder As String) As clsMyToolStripMenuItem
         Const ItemNodeName As String = "ITEM"
-        Const ItemAttribTittle As String = "title"
+        Const ItemAttribTitle As String = "title"
         Const ItemAttribPath As String = "path"
         Const ItemAttribPar As String = "par"
         Const ItemAttribRunin As String = "runin"
 
         Dim ns As XNamespace = ""
         Dim ItemName As XName = ns.GetName(ItemNodeName)
-        Dim ItemTittle As XName = ns.GetName(ItemAttribTittle)
+        Dim ItemTitle As XName = ns.GetName(ItemAttribTitle)
         Dim ItemPath As XName = ns.GetName(ItemAttribPath)
         Dim ItemPar As XName = ns.GetName(ItemAttribPar)
         Dim ItemRunin As XName = ns.GetName(ItemAttribRunin)
@@ -214,14 +214,14 @@ Public Class FormGomi
         MenuItemEditing.DropDownDirection = ToolStripDropDownDirection.Left
 
         Dim _item As New XElement(ItemName)
-        _item.Add(New XAttribute(ItemTittle, ""))
+        _item.Add(New XAttribute(ItemTitle, ""))
         _item.Add(New XAttribute(ItemPath, ""))
         _item.Add(New XAttribute(ItemPar, ""))
         _item.Add(New XAttribute(ItemRunin, ""))
         _item.Add("")
 
         With _item
-            .Attribute(ItemAttribTittle).Value = MenuItemEditing.Text
+            .Attribute(ItemAttribTitle).Value = MenuItemEditing.Text
             .Attribute(ItemAttribPath).Value = Button.path
             .Attribute(ItemAttribPar).Value = Button.par
             .Attribute(ItemAttribRunin).Value = Button.runin
@@ -245,7 +245,7 @@ Public Class FormGomi
     End Function
     Public Sub AddDefaultLink(Enlace As String, Optional OwnerItem As clsMyToolStripMenuItem = Nothing)
         Const ItemNodeName As String = "ITEM"
-        Const ItemAttribTittle As String = "title"
+        Const ItemAttribTitle As String = "title"
         Const ItemAttribPath As String = "path"
         Const ItemAttribPar As String = "par"
         Const ItemAttribRunin As String = "runin"
@@ -259,7 +259,7 @@ Public Class FormGomi
 
         Dim ns As XNamespace = ""
         Dim ItemName As XName = ns.GetName(ItemNodeName)
-        Dim ItemTittle As XName = ns.GetName(ItemAttribTittle)
+        Dim ItemTitle As XName = ns.GetName(ItemAttribTitle)
         Dim ItemPath As XName = ns.GetName(ItemAttribPath)
         Dim ItemPar As XName = ns.GetName(ItemAttribPar)
         Dim ItemRunin As XName = ns.GetName(ItemAttribRunin)
@@ -295,7 +295,7 @@ Public Class FormGomi
             MenuItemEditing.DropDownDirection = ToolStripDropDownDirection.Left
 
             Dim _item_1 As New XElement(ItemName)
-            _item_1.Add(New XAttribute(ItemTittle, ""))
+            _item_1.Add(New XAttribute(ItemTitle, ""))
             _item_1.Add(New XAttribute(ItemPath, ""))
             _item_1.Add(New XAttribute(ItemPar, ""))
             _item_1.Add(New XAttribute(ItemRunin, ""))
@@ -303,7 +303,7 @@ Public Class FormGomi
 
             _item = _item_1
             With _item
-                .Attribute(ItemAttribTittle).Value = MenuItemEditing.Text
+                .Attribute(ItemAttribTitle).Value = MenuItemEditing.Text
                 .Attribute(ItemAttribPath).Value = _button.path
                 .Attribute(ItemAttribPar).Value = _button.par
                 .Attribute(ItemAttribRunin).Value = _button.runin
@@ -1109,13 +1109,13 @@ Public Class FormGomi
 
                     Dim ns As XNamespace = ""
                     Dim ItemName As XName = ns.GetName("ITEM")
-                    Dim ItemTittle As XName = ns.GetName("title")
+                    Dim ItemTitle As XName = ns.GetName("title")
                     Dim ItemPath As XName = ns.GetName("path")
                     Dim ItemPar As XName = ns.GetName("par")
                     Dim ItemRunin As XName = ns.GetName("runin")
 
                     Dim _item_1 As New XElement(ItemName)
-                    _item_1.Add(New XAttribute(ItemTittle, ""))
+                    _item_1.Add(New XAttribute(ItemTitle, ""))
                     _item_1.Add(New XAttribute(ItemPath, ""))
                     _item_1.Add(New XAttribute(ItemPar, ""))
                     _item_1.Add(New XAttribute(ItemRunin, ""))
