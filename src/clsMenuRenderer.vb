@@ -160,12 +160,12 @@ Public Class clsMenuRenderer
                     ' Unselected marker items are drawn dark gray and square. Other items get a
                     ' gray fill, and non-string tags use the popup border colour.
                     If e.Item.Tag = "do not change during rendering" Then
-                        clsColors.DrawRoundedRectangleAndFill(e.Graphics, rc2.Left, rc2.Top + 1, rc2.Width - 3, rc2.Height - 5, 1, Color.FromArgb(Convert.ToInt32("FF404040", 16)), Color.DarkGray, Color.DarkGray)
+                        clsColors.DrawRoundedRectangleAndFill(e.Graphics, rc2.Left, rc2.Top + 1, rc2.Width - 3, rc2.Height - 5, 1, Color.FromArgb(&HFF404040), Color.DarkGray, Color.DarkGray)
                     Else
-                        clsColors.DrawRoundedRectangleAndFill(e.Graphics, rc2.Left, rc2.Top + 1, rc2.Width - 3, rc2.Height - 5, 20, clsColors.clrToolstripBtn_Border, Color.White, Color.FromArgb(Convert.ToInt32("FFBBBBBB", 16)))
+                        clsColors.DrawRoundedRectangleAndFill(e.Graphics, rc2.Left, rc2.Top + 1, rc2.Width - 3, rc2.Height - 5, 20, clsColors.clrToolstripBtn_Border, Color.White, Color.FromArgb(&HFFBBBBBB))
                     End If
                 Else
-                    clsColors.DrawRoundedRectangleAndFill(e.Graphics, rc2.Left, rc2.Top + 1, rc2.Width - 3, rc2.Height - 5, 20, clsColors.clrToolstripBtnPopUp_Border, Color.White, Color.FromArgb(Convert.ToInt32("FFBBBBBB", 16)))
+                    clsColors.DrawRoundedRectangleAndFill(e.Graphics, rc2.Left, rc2.Top + 1, rc2.Width - 3, rc2.Height - 5, 20, clsColors.clrToolstripBtnPopUp_Border, Color.White, Color.FromArgb(&HFFBBBBBB))
                 End If
 
             End If
@@ -204,9 +204,9 @@ Public Class clsMenuRenderer
                 ' text drawing.
                 If e.Item.Tag = "do not change during rendering" Then
                     If e.Item.Selected Then
-                        TextRenderer.DrawText(e.Graphics, e.Text, e.TextFont, e.TextRectangle, Color.FromArgb(Convert.ToInt32("FF404040", 16)), Color.Transparent, TextFormatFlags.VerticalCenter)
+                        TextRenderer.DrawText(e.Graphics, e.Text, e.TextFont, e.TextRectangle, Color.FromArgb(&HFF404040), Color.Transparent, TextFormatFlags.VerticalCenter)
                     Else
-                        TextRenderer.DrawText(e.Graphics, e.Text, e.TextFont, e.TextRectangle, Color.FromArgb(Convert.ToInt32("FF404040", 16)), Color.Transparent, TextFormatFlags.VerticalCenter)
+                        TextRenderer.DrawText(e.Graphics, e.Text, e.TextFont, e.TextRectangle, Color.FromArgb(&HFF404040), Color.Transparent, TextFormatFlags.VerticalCenter)
                     End If
                 Else
                     TextRenderer.DrawText(e.Graphics, e.Text, e.TextFont, e.TextRectangle, Color.Black, Color.Transparent, TextFormatFlags.VerticalCenter)
