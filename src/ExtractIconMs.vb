@@ -30,10 +30,9 @@ Public Class ExtractIconMS
 #End Region
 
     Public Shared Function GetIcon(ByVal Path As String) As Icon
-        Dim success As IntPtr
         Dim fi As New SHFILEINFO
         Try
-            success = SHGetFileInfo(Path, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON Or SHGFI_SMALLICON)
+            SHGetFileInfo(Path, 0, fi, Marshal.SizeOf(fi), SHGFI_ICON Or SHGFI_SMALLICON)
             If fi.hIcon = 0 Then
                 ' Mid returns fewer characters for short paths rather than failing.
                 Dim str As String = Mid(Path, 1, 4).ToUpper()

@@ -27,8 +27,7 @@ Public Class FormEditarEnlace
     Private Sub FormEditarEnlace_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FormGomi.myHideTimer.Stop()
         'obtener cuando se ha pulsado el botón de edicion
-        Dim ButtonStructure As Object = MenuItemEditing.Tag
-        Me.ButtonTag = CType(ButtonStructure, ButtonTagStructure)
+        Me.ButtonTag = CType(MenuItemEditing.Tag, ButtonTagStructure)
         TextBoxNombre.Text = MenuItemEditing.Text
 
         If TextBoxNombre.Text = "" Then
@@ -47,7 +46,6 @@ Public Class FormEditarEnlace
     Private Sub ButtonAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAceptar.Click
         Try
             Dim _tokens() As String
-            Dim _programa As Boolean = False
 
             If TextBoxNombre.Text <> "" Then
                 ' An empty folder is taken from the link up to its last "\" (tried first), else

@@ -241,7 +241,7 @@ Public Class FormGomi
         Me.MenuStripAccesos.Items.Add(MenuItemEditing)
         SetFormPositionXY()
         CurrentItems += 1
-        Return DirectCast(MenuItemEditing, clsMyToolStripMenuItem)
+        Return MenuItemEditing
     End Function
     Public Sub AddDefaultLink(Enlace As String, Optional OwnerItem As clsMyToolStripMenuItem = Nothing)
         Const ItemNodeName As String = "ITEM"
@@ -294,14 +294,12 @@ Public Class FormGomi
             MenuItemEditing.TextAlign = ContentAlignment.MiddleLeft
             MenuItemEditing.DropDownDirection = ToolStripDropDownDirection.Left
 
-            Dim _item_1 As New XElement(ItemName)
-            _item_1.Add(New XAttribute(ItemTitle, ""))
-            _item_1.Add(New XAttribute(ItemPath, ""))
-            _item_1.Add(New XAttribute(ItemPar, ""))
-            _item_1.Add(New XAttribute(ItemRunin, ""))
-            _item_1.Add("")
-
-            _item = _item_1
+            _item = New XElement(ItemName)
+            _item.Add(New XAttribute(ItemTitle, ""))
+            _item.Add(New XAttribute(ItemPath, ""))
+            _item.Add(New XAttribute(ItemPar, ""))
+            _item.Add(New XAttribute(ItemRunin, ""))
+            _item.Add("")
             With _item
                 .Attribute(ItemAttribTitle).Value = MenuItemEditing.Text
                 .Attribute(ItemAttribPath).Value = _button.path
@@ -871,7 +869,6 @@ Public Class FormGomi
         Dim _thisNodeTag As ButtonTagStructure
         Dim _itemDestinoNode As XElement
         Dim _movingNode As XElement
-        Dim _newItem As clsMyToolStripMenuItem
         Dim _itemTag As ButtonTagStructure
         Dim _parent As clsMyToolStripMenuItem
         Try
@@ -891,59 +888,43 @@ Public Class FormGomi
                     Select Case PendingMovement
                         Case Movement.Encima
                             If menuItem.OwnerItem Is Nothing Then
-                                _newItem = New clsMyToolStripMenuItem
-
-                                _newItem = MenuItemContextMenuShown
-
                                 If MenuItemContextMenuShown.OwnerItem Is Nothing Then
                                     Me.MenuStripAccesos.Items.Remove(MenuItemContextMenuShown)
                                 Else
                                     MenuItemContextMenuShown.GetCurrentParent.Items.Remove(MenuItemContextMenuShown)
                                 End If
 
-                                Me.MenuStripAccesos.Items.Insert(Me.MenuStripAccesos.Items.IndexOf(EventMenu) + 1, _newItem)
+                                Me.MenuStripAccesos.Items.Insert(Me.MenuStripAccesos.Items.IndexOf(EventMenu) + 1, MenuItemContextMenuShown)
 
                                 _itemDestinoNode.AddAfterSelf(_movingNode)
                             Else
-                                _newItem = New clsMyToolStripMenuItem
-
-                                _newItem = MenuItemContextMenuShown
-
                                 If MenuItemContextMenuShown.OwnerItem Is Nothing Then
                                     Me.MenuStripAccesos.Items.Remove(MenuItemContextMenuShown)
                                 Else
                                     MenuItemContextMenuShown.GetCurrentParent.Items.Remove(MenuItemContextMenuShown)
                                 End If
 
-                                menuItem.GetCurrentParent.Items.Insert(menuItem.GetCurrentParent.Items.IndexOf(EventMenu), _newItem)
+                                menuItem.GetCurrentParent.Items.Insert(menuItem.GetCurrentParent.Items.IndexOf(EventMenu), MenuItemContextMenuShown)
                                 _itemDestinoNode.AddBeforeSelf(_movingNode)
                             End If
                         Case Movement.Inferior
                             If menuItem.OwnerItem Is Nothing Then
-                                _newItem = New clsMyToolStripMenuItem
-
-                                _newItem = MenuItemContextMenuShown
-
                                 If MenuItemContextMenuShown.OwnerItem Is Nothing Then
                                     Me.MenuStripAccesos.Items.Remove(MenuItemContextMenuShown)
                                 Else
                                     MenuItemContextMenuShown.GetCurrentParent.Items.Remove(MenuItemContextMenuShown)
                                 End If
 
-                                Me.MenuStripAccesos.Items.Insert(Me.MenuStripAccesos.Items.IndexOf(EventMenu), _newItem)
+                                Me.MenuStripAccesos.Items.Insert(Me.MenuStripAccesos.Items.IndexOf(EventMenu), MenuItemContextMenuShown)
                                 _itemDestinoNode.AddBeforeSelf(_movingNode)
                             Else
-                                _newItem = New clsMyToolStripMenuItem
-
-                                _newItem = MenuItemContextMenuShown
-
                                 If MenuItemContextMenuShown.OwnerItem Is Nothing Then
                                     Me.MenuStripAccesos.Items.Remove(MenuItemContextMenuShown)
                                 Else
                                     MenuItemContextMenuShown.GetCurrentParent.Items.Remove(MenuItemContextMenuShown)
                                 End If
 
-                                menuItem.GetCurrentParent.Items.Insert(menuItem.GetCurrentParent.Items.IndexOf(EventMenu) + 1, _newItem)
+                                menuItem.GetCurrentParent.Items.Insert(menuItem.GetCurrentParent.Items.IndexOf(EventMenu) + 1, MenuItemContextMenuShown)
                                 _itemDestinoNode.AddAfterSelf(_movingNode)
                             End If
                         Case Movement.Dentro
@@ -1114,14 +1095,12 @@ Public Class FormGomi
                     Dim ItemPar As XName = ns.GetName("par")
                     Dim ItemRunin As XName = ns.GetName("runin")
 
-                    Dim _item_1 As New XElement(ItemName)
-                    _item_1.Add(New XAttribute(ItemTitle, ""))
-                    _item_1.Add(New XAttribute(ItemPath, ""))
-                    _item_1.Add(New XAttribute(ItemPar, ""))
-                    _item_1.Add(New XAttribute(ItemRunin, ""))
-                    _item_1.Add("")
-
-                    _newXmlItem = _item_1
+                    _newXmlItem = New XElement(ItemName)
+                    _newXmlItem.Add(New XAttribute(ItemTitle, ""))
+                    _newXmlItem.Add(New XAttribute(ItemPath, ""))
+                    _newXmlItem.Add(New XAttribute(ItemPar, ""))
+                    _newXmlItem.Add(New XAttribute(ItemRunin, ""))
+                    _newXmlItem.Add("")
                     With _newXmlItem
                         .Attribute("title").Value = MenuItemEditing.Text
                         .Attribute("path").Value = _itemTag.path

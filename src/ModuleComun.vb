@@ -124,32 +124,27 @@ Module ModuleComun
     Public Function GetSafari() As String
         ' Each getter passes a key that GetOfficeAppPath compares case-sensitively, so "Safari"
         ' must match exactly there.
-        Dim WMRP As String = GetOfficeAppPath("Safari")
-        Return WMRP
+        Return GetOfficeAppPath("Safari")
     End Function
 
     ' https://msdn.microsoft.com/en-us/library/ms537508(v=vs.85).aspx
     Public Function GetOpera() As String
-        Dim WMRP As String = GetOfficeAppPath("Opera")
-        Return WMRP
+        Return GetOfficeAppPath("Opera")
     End Function
 
     ' https://msdn.microsoft.com/en-us/library/ms537508(v=vs.85).aspx
     Public Function GetIExplorer() As String
-        Dim WMRP As String = GetOfficeAppPath("IExplorer")
-        Return WMRP
+        Return GetOfficeAppPath("IExplorer")
     End Function
 
     ' https://msdn.microsoft.com/en-us/library/ms537508(v=vs.85).aspx
     Public Function GetFireFox() As String
-        Dim WMRP As String = GetOfficeAppPath("FireFox")
-        Return WMRP
+        Return GetOfficeAppPath("FireFox")
     End Function
 
     ' https://msdn.microsoft.com/en-us/library/ms537508(v=vs.85).aspx
     Public Function GetGoogleChrome() As String
-        Dim WMRP As String = GetOfficeAppPath("Chrome")
-        Return WMRP
+        Return GetOfficeAppPath("Chrome")
     End Function
 
 #End Region
@@ -158,33 +153,27 @@ Module ModuleComun
 
 
     Public Function GetNotePadPath() As String
-        Dim WMRP As String = GetOfficeAppPath("NotePad")
-        Return WMRP
+        Return GetOfficeAppPath("NotePad")
     End Function
 
     Public Function GetWordPath() As String
-        Dim WMRP As String = GetOfficeAppPath("Word.Application")
-        Return WMRP
+        Return GetOfficeAppPath("Word.Application")
     End Function
 
     Public Function GetExcelPath() As String
-        Dim WMRP As String = GetOfficeAppPath("Excel.Application")
-        Return WMRP
+        Return GetOfficeAppPath("Excel.Application")
     End Function
 
     Public Function GetAccessPath() As String
-        Dim WMRP As String = GetOfficeAppPath("Access.Application")
-        Return WMRP
+        Return GetOfficeAppPath("Access.Application")
     End Function
 
     Public Function GetOutlookPath() As String
-        Dim WMRP As String = GetOfficeAppPath("Outlook.Application")
-        Return WMRP
+        Return GetOfficeAppPath("Outlook.Application")
     End Function
 
     Public Function GetPowerPointPath() As String
-        Dim WMRP As String = GetOfficeAppPath("PowerPoint.Application")
-        Return WMRP
+        Return GetOfficeAppPath("PowerPoint.Application")
     End Function
 
 #End Region

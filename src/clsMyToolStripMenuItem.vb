@@ -20,15 +20,6 @@ Public Class clsMyToolStripMenuItem
     End Sub
 
     Protected Overrides Sub SetBounds(ByVal rect As Rectangle)
-        Dim rectCustom As Rectangle = New Rectangle()
-        rectCustom = rect
-
-        If Not Me.Parent Is Nothing Then
-            If Me.Parent.Name <> "MenuStripAccesos" Then
-                rectCustom.X += 20
-            End If
-        End If
-
         ' Mono's vertical stack puts every right-aligned item at the same bottom spot: stack them
         ' bottom-up in the strip's order, as Windows does.
         If Alignment = ToolStripItemAlignment.Right AndAlso TypeOf Owner Is MenuStrip AndAlso Owner.Orientation = Orientation.Vertical AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
