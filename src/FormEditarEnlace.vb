@@ -76,7 +76,7 @@ Public Class FormEditarEnlace
             End If
 
         Catch ex As Exception
-            ShowError(10, "MenuItem_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "MenuItem_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True)
         End Try
     End Sub
 

@@ -87,7 +87,7 @@ Public Class FormGomi
                     frm.Focus()
                 End If
             Catch ex As Exception
-                ShowError(10, "myTimer_Tick: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+                ShowError(MsgErrorId.err_codigo, "myTimer_Tick: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
             End Try
         End SyncLock
     End Sub
@@ -391,7 +391,7 @@ Public Class FormGomi
             ToolStripMenuItemActualizar.Text = DataRowLanguageTexts("TxtReset").ToString
             NotifyIconGomi.BalloonTipText = DataRowLanguageTexts("MsgBalloon").ToString
         Catch ex As Exception
-            ShowError(10, "LoadXMLLanguages: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "LoadXMLLanguages: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Private Sub FindCreateXMLDatos()
@@ -410,7 +410,7 @@ Public Class FormGomi
             End If
             System.IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "\InitLanguages.xml", DataDir & "\Zenvirio\languages.xml", True)
         Catch ex As Exception
-            ShowError(10, "FindCreateXMLDatos: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "FindCreateXMLDatos: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Private Sub OpenProgDoc()
@@ -422,7 +422,7 @@ Public Class FormGomi
         End While
         If ThreadError Then
             frm = New FormEditarEnlace
-            ShowError(15, "", False)
+            ShowError(MsgErrorId.err_open_prog_doc, "", False)
             MenuItemContextMenuShown = EventMenu
             MenuItemModificar_Click(menuItem1, New EventArgs)
         End If
@@ -458,7 +458,7 @@ Public Class FormGomi
             BackgroundWorkerHandShake.WorkerReportsProgress = False
             BackgroundWorkerHandShake.WorkerSupportsCancellation = False
         Catch ex As Exception
-            ShowError(10, "InitControls: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "InitControls: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Private Sub SetFormPositionXY()
@@ -488,7 +488,7 @@ Public Class FormGomi
                 MenuStripAccesos.Show()
             End SyncLock
         Catch ex As Exception
-            ShowError(10, "SetFormPositionXY: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "SetFormPositionXY: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Private Sub UpdateGreenGrayArrowsInRoot()
@@ -513,7 +513,7 @@ Public Class FormGomi
                 End If
             Next
         Catch ex As Exception
-            ShowError(10, "UpdateGreenGrayArrowsInRoot: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "UpdateGreenGrayArrowsInRoot: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Private Sub UpdateGreenGrayArrowsInSubs(menuitemsfound As ToolStripItemCollection)
@@ -538,7 +538,7 @@ Public Class FormGomi
                 End If
             Next
         Catch ex As Exception
-            ShowError(10, "UpdateGreenGrayArrowsInSubs: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "UpdateGreenGrayArrowsInSubs: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
 #End Region
@@ -560,7 +560,7 @@ Public Class FormGomi
             NotifyIconGomi.BalloonTipTitle = "Zenvirio " & ZenvirioVersion
             NotifyIconGomi.BalloonTipIcon = ToolTipIcon.Info
         Catch ex As Exception
-            ShowError(10, "InitNotifyIcon: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "InitNotifyIcon: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
             Me.Close()
         End Try
     End Sub
@@ -612,7 +612,7 @@ Public Class FormGomi
             MenuItemNuevoEnRaíz = False
         Catch ex As Exception
             MenuItemNuevoEnRaíz = False
-            ShowError(10, "ToolStripMenuItemNuevo_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "ToolStripMenuItemNuevo_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Private Sub ToolStripMenuItemOcultar_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemOcultar.Click
@@ -698,7 +698,7 @@ Public Class FormGomi
 
             ToolStripMenuItemControl.ShowDropDown()
         Catch ex As Exception
-            ShowError(10, "SetLanguage: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "SetLanguage: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
 #End Region
@@ -718,14 +718,14 @@ Public Class FormGomi
             AddProgNode(xmlTree.Root, Nothing)
 
             If ErrorAddProgNode Then
-                ShowError(10, "", False)
+                ShowError(MsgErrorId.err_codigo, "", False)
                 Close()
             End If
         Catch ex As XmlException
             ShowMsgBox("", ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
             Me.Close()
         Catch ex As Exception
-            ShowError(10, "LoadXMLDatosProgs: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "LoadXMLDatosProgs: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Private Sub AddProgNode(ByRef inXmlNode As XElement, CurrentMenuItem As clsMyToolStripMenuItem)
@@ -836,7 +836,7 @@ Public Class FormGomi
             menuItem.ShowDropDown()
             Me.Focus()
         Catch ex As Exception
-            ShowError(10, "MenuItem_MouseHover: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "MenuItem_MouseHover: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Public Sub MenuItem_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
@@ -861,7 +861,7 @@ Public Class FormGomi
                 frmContext.Show()
             End If
         Catch ex As Exception
-            ShowError(10, "MenuItem_MouseDown: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "MenuItem_MouseDown: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Public Sub MenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -956,7 +956,7 @@ Public Class FormGomi
             End If
             menuItem = Nothing
         Catch ex As Exception
-            ShowError(10, "MenuItem_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "MenuItem_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
 
@@ -1001,7 +1001,7 @@ Public Class FormGomi
             myTimer.Start()
         Catch ex As Exception
             frm = Nothing
-            ShowError(10, "MenuItemModificar_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "MenuItemModificar_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Public Sub OpenFormEditar(NewElement As Boolean)
@@ -1160,7 +1160,7 @@ Public Class FormGomi
             frm = Nothing
         Catch ex As Exception
             frm = Nothing
-            ShowError(10, "MenuItemNuevo_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "MenuItemNuevo_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Public Sub MenuItemMoverARaiz_Click(sender As Object, e As EventArgs)
@@ -1182,7 +1182,7 @@ Public Class FormGomi
             ' Force repaint
             SetFormPositionXY()
         Catch ex As Exception
-            ShowError(10, "MenuItemMoverARaiz_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "MenuItemMoverARaiz_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
     Public Sub MenuItemEliminar_Click(sender As Object, e As EventArgs)
@@ -1220,7 +1220,7 @@ Public Class FormGomi
             myHideTimer.Start()
             myTimer.Start()
         Catch ex As Exception
-            ShowError(10, "MenuItemEliminar_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
+            ShowError(MsgErrorId.err_codigo, "MenuItemEliminar_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, True)
         End Try
     End Sub
 
