@@ -213,7 +213,7 @@ Module ModuleComun
     Private Function GetOfficeAppPath(ByVal ProgID As String) As String
 
         Try
-            ' 2. Check Client Directory Path (Key value may be "Path" or may be CLSID - Example: Word 2007)
+            ' Check Client Directory Path (Key value may be "Path" or may be CLSID - Example: Word 2007)
             Dim RegistryKey As String
             Dim NewRegistryKey As String
             Dim RegCLSID As String
